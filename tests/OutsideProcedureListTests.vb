@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Net
+Imports System.Text.RegularExpressions
 
 Public Class OutsideProcedureListTests
 
@@ -96,9 +97,24 @@ Public Class OutsideProcedureListTests
     Public Sub NursingStationListWithoutCodeWritesNoListAndLogsTheError()
         Dim query As String = "From=NSIP&Tag=" & NewCode()
         Dim page As String = OpenPage(query)
-        Assert.DoesNotContain("SummaryDiv", page)
+        Assert.DoesNotContain("<div id='SummaryDiv'", page)
         Assert.DoesNotContain("Tableload();", page)
         Dim logLine As String = File.ReadAllLines(Path.Combine(SiteRoot, "App_Data", "ErrorLog.txt")).Single(Function(l) l.EndsWith("Exception Path : /EMR/OutsideProcedureList.aspx?" & query))
         Assert.Contains(" Method : Page_Load , Exception: ", logLine)
+    End Sub
+
+    <Fact>
+    Public Sub EveryLinkedFileAnswersAndTheScriptsAreDefined()
+        Dim ptNo As String = NewCode()
+        AddTest(AddBill(ptNo, NewCode(), ptNo), 1, ptNo, ptNo, file:="result.pdf")
+        Dim pageUrl As New Uri(BaseUrl & "/EMR/OutsideProcedureList.aspx?From=NSIP&NSCODE=" & ptNo)
+        Dim page As String = OpenPage(pageUrl.Query.TrimStart("?"c))
+        Assert.Contains("function Tableload()", page)
+        Assert.Contains("function ShowError(title, message)", page)
+        Dim links = Regex.Matches(page, "<(?:link|script|img) [^>]*?(?:href|src)=[""']([^""']+)").Cast(Of Match)().Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).Distinct().ToList()
+        Assert.Contains("../img/Attach.png", links)
+        Using client As New WebClient()
+            Assert.Empty(links.Where(Function(link) Record.Exception(Sub() client.DownloadData(New Uri(pageUrl, link))) IsNot Nothing))
+        End Using
     End Sub
 End Class

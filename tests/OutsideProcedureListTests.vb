@@ -5,15 +5,16 @@ Imports System.Text.RegularExpressions
 Public Class OutsideProcedureListTests
 
     ' Bills an outside test for doCode/nsCode today and 30 days ago, which the page at query must
-    ' list, and ones it must not: for otherDo/otherNs, 31 days ago, and an in-house one.
+    ' list, and ones it must not: for otherDo/otherNs, 31 days ago, tomorrow, and an in-house one.
     Private Sub CheckFilter(ByVal query As String, ByVal doCode As String, ByVal nsCode As String, ByVal otherDo As String, ByVal otherNs As String)
         Dim listed() As String = {NewCode(), NewCode()}
-        Dim hidden() As String = {NewCode(), NewCode(), NewCode()}
+        Dim hidden() As String = {NewCode(), NewCode(), NewCode(), NewCode()}
         AddTest(AddBill(listed(0), doCode, nsCode), 1, listed(0), listed(0))
         AddTest(AddBill(listed(1), doCode, nsCode, 30), 1, listed(1), listed(1))
         AddTest(AddBill(hidden(0), otherDo, otherNs), 1, hidden(0), hidden(0))
         AddTest(AddBill(hidden(1), doCode, nsCode, 31), 1, hidden(1), hidden(1))
-        AddTest(AddBill(hidden(2), doCode, nsCode), 1, hidden(2), hidden(2), outside:=0)
+        AddTest(AddBill(hidden(2), doCode, nsCode, -1), 1, hidden(2), hidden(2))
+        AddTest(AddBill(hidden(3), doCode, nsCode), 1, hidden(3), hidden(3), outside:=0)
         Dim page As String = OpenPage(query)
         For Each code In listed
             Assert.Contains("Proc " & code, page)

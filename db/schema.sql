@@ -2,7 +2,7 @@
 CREATE TABLE patient (
     pt_no text PRIMARY KEY,
     ptc_ptname text NOT NULL,
-    ptc_sex text NOT NULL, -- M, F, T or O
+    ptc_sex text, -- M, F, T or O; NULL where not recorded
     ptc_dob date NOT NULL
 );
 

@@ -178,7 +178,7 @@ Public Class EMR_OutsideProcedureList
                         StrHTML.AppendLine("<td><label>" & HtmlText(dr("pt_no")) & "</label></td>")
                         StrHTML.AppendLine("<td><label>" & HtmlText(dr("ptc_ptname")) & "</label></td>")
 
-                        StrHTML.AppendLine("<td><label>" & HtmlText(dr("PtAge")) & "/" & GetGender(dr("PTC_SEX")) & "</label></td>")
+                        StrHTML.AppendLine("<td><label>" & HtmlText(dr("PtAge")) & "/" & GetGender(dr("PTC_SEX").ToString()) & "</label></td>")
                         StrHTML.AppendLine("<td><label>" & HtmlText(dr("BM_NO")) & "</label></td>")
 
                         ' Group headers are shown bold with a pointer cursor to set them apart

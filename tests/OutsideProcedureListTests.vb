@@ -55,17 +55,17 @@ Public Class OutsideProcedureListTests
         AddTest(slno1, 1, "G" & pt1, "S2" & pt1)
         AddTest(slno1, 1, "G" & pt1, "S1" & pt1)
         AddTest(slno1, 2, "P" & pt1, "P" & pt1)
-        Dim slno2 As Integer = AddBill(pt2, doCode, Nothing)
+        Dim slno2 As Integer = AddBill(pt2, doCode, Nothing, sex:=Nothing)
         AddTest(slno2, 1, "G" & pt2, "S" & pt2)
         Dim page As String = OpenPage("From=CD&DoCode=" & doCode)
         Dim key1 As String = slno1 & "G" & pt1 & "1"
         Dim expected() As String = {
-            "<tr  id='tr" & key1 & "'", "<td>1</td>", "<td style='font-weight:bold;cursor:pointer;'><label style='cursor:pointer;'>Proc G" & pt1 & "</label></td>",
+            "<tr  id='tr" & key1 & "'", "<td>1</td>", "<td><label>40/Male</label></td>", "<td style='font-weight:bold;cursor:pointer;'><label style='cursor:pointer;'>Proc G" & pt1 & "</label></td>",
             "<tr style='display:none;' class='tr" & key1 & "' data-rowsub='Yes'>", "<td>(1) &nbsp;&nbsp;Proc S1" & pt1 & "</td>", "<td>Remarks S1" & pt1 & "</td>",
             "<tr style='display:none;' class='tr" & key1 & "' data-rowsub='Yes'>", "<td>(2) &nbsp;&nbsp;Proc S2" & pt1 & "</td>",
             "<tr  id='tr" & slno1 & "P" & pt1 & "2'", "<td>2</td>", "<td><label>Proc P" & pt1 & "</label></td>", "<td>Remarks P" & pt1 & "</td>", "</tr>",
             "<tr  id='tr" & slno2 & "G" & pt2 & "1'", "<td>3</td>", "<td><label>" & pt2 & "</label></td>", "<td><label>Patient " & pt2 & "</label></td>",
-            "<td><label>40/Male</label></td>", "<td><label>B" & pt2 & "</label></td>", "<td>(1) &nbsp;&nbsp;Proc S" & pt2 & "</td>", "</tbody>"}
+            "<td><label>40/Other</label></td>", "<td><label>B" & pt2 & "</label></td>", "<td>(1) &nbsp;&nbsp;Proc S" & pt2 & "</td>", "</tbody>"}
         Dim at As Integer = 0
         For Each part In expected
             at = page.IndexOf(part, at, StringComparison.Ordinal)

@@ -31,11 +31,11 @@ Friend Module Site
         End Using
     End Function
 
-    ' Adds patient ptNo (male, born 40 years ago) and a bill "B"+ptNo for it, billed daysAgo days
-    ' ago; returns the bill's bmc_slno.
-    Public Function AddBill(ByVal ptNo As String, ByVal doCode As String, ByVal nsCode As String, Optional ByVal daysAgo As Integer = 0) As Integer
-        Return CInt(Execute("WITH p AS (INSERT INTO patient VALUES (@p0, 'Patient ' || @p0, 'M', current_date - interval '40 years') RETURNING pt_no) " &
-            "INSERT INTO bill (bm_no, bm_date, pt_no, do_code, ns_code) SELECT 'B' || @p0, current_date - @p3, pt_no, @p1, @p2 FROM p RETURNING bmc_slno", ptNo, doCode, nsCode, daysAgo))
+    ' Adds patient ptNo (of sex code sex, born 40 years ago) and a bill "B"+ptNo for it, billed
+    ' daysAgo days ago; returns the bill's bmc_slno.
+    Public Function AddBill(ByVal ptNo As String, ByVal doCode As String, ByVal nsCode As String, Optional ByVal daysAgo As Integer = 0, Optional ByVal sex As String = "M") As Integer
+        Return CInt(Execute("WITH p AS (INSERT INTO patient VALUES (@p0, 'Patient ' || @p0, @p4, current_date - interval '40 years') RETURNING pt_no) " &
+            "INSERT INTO bill (bm_no, bm_date, pt_no, do_code, ns_code) SELECT 'B' || @p0, current_date - @p3, pt_no, @p1, @p2 FROM p RETURNING bmc_slno", ptNo, doCode, nsCode, daysAgo, sex))
     End Function
 
     ' Adds a test of bill line (slno, cnt) for procedure pdCode, sub-procedure subCode (pdCode

@@ -123,34 +123,24 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Function __BuildControl__control2() As HtmlHead
             Dim ctrl As HtmlHead = New HtmlHead("head")
-            Dim title As HtmlTitle = Me.__BuildControl__control3()
-            Dim link1, link2, link3, link4, link5, link6, link7, link8 As HtmlLink
             Dim parser As IParserAccessor = ctrl
             ' Children render in the order they are added. Stylesheets added later win ties in the
             ' CSS cascade, so reordering these links can change the page's look.
-            parser.AddParsedSubObject(title)
-            link1 = Me.__BuildControl__control4()
-            parser.AddParsedSubObject(link1)
-            link2 = Me.__BuildControl__control5()
-            parser.AddParsedSubObject(link2)
-            link3 = Me.__BuildControl__control6()
-            parser.AddParsedSubObject(link3)
-            link4 = Me.__BuildControl__control7()
-            parser.AddParsedSubObject(link4)
-            link5 = Me.__BuildControl__control8()
-            parser.AddParsedSubObject(link5)
-            link6 = Me.__BuildControl__control9()
-            parser.AddParsedSubObject(link6)
+            parser.AddParsedSubObject(Me.__BuildControl__control3())
+            parser.AddParsedSubObject(Me.__BuildControl__control4())
+            parser.AddParsedSubObject(Me.__BuildControl__control5())
+            parser.AddParsedSubObject(Me.__BuildControl__control6())
+            parser.AddParsedSubObject(Me.__BuildControl__control7())
+            parser.AddParsedSubObject(Me.__BuildControl__control8())
+            parser.AddParsedSubObject(Me.__BuildControl__control9())
             ' The offset/length pairs tile the resource without gaps: 0+437=437, 437+9234=9671,
             ' 9671+904=10575. Any change to the static markup shifts all three.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 437, True))
-            link7 = Me.__BuildControl__control10()
-            parser.AddParsedSubObject(link7)
+            parser.AddParsedSubObject(Me.__BuildControl__control10())
             ' The browser runs these scripts in document order, so date.js loads before
             ' jquery.datetimepicker.js.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    <script src=""../jqueryui/js/date.js"" type=""text/javascript""></script>" & vbCrLf & "    <script type=""text/javascript"" src=""../jqueryui/js/jquery.datetimepicker.js"" charset=""utf-8""></script>" & vbCrLf & "    "))
-            link8 = Me.__BuildControl__control11()
-            parser.AddParsedSubObject(link8)
+            parser.AddParsedSubObject(Me.__BuildControl__control11())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(437, 9234, True))
             Return ctrl
         End Function
@@ -207,22 +197,15 @@ Namespace ASP
             Dim ctrl As HtmlForm = New HtmlForm()
             Me.form2 = ctrl
             ctrl.ID = "form2"
-            Dim closeButton As HtmlGenericControl
-            Dim scriptManager As ScriptManager
-            Dim titleDiv, testDiv As HtmlGenericControl
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
-            closeButton = Me.__BuildControlDivRightCloseButton()
-            parser.AddParsedSubObject(closeButton)
+            parser.AddParsedSubObject(Me.__BuildControlDivRightCloseButton())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "    " & vbCrLf & "         "))
-            scriptManager = Me.__BuildControlscript1()
-            parser.AddParsedSubObject(scriptManager)
+            parser.AddParsedSubObject(Me.__BuildControlscript1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "         "))
-            titleDiv = Me.__BuildControlDiv1()
-            parser.AddParsedSubObject(titleDiv)
+            parser.AddParsedSubObject(Me.__BuildControlDiv1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "         " & vbCrLf & "                " & vbCrLf & "    "))
-            testDiv = Me.__BuildControlDivTest()
-            parser.AddParsedSubObject(testDiv)
+            parser.AddParsedSubObject(Me.__BuildControlDivTest())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(9671, 904, True))
             Return ctrl
         End Function
@@ -232,17 +215,13 @@ Namespace ASP
             ' Culture is set before any control is created, so culture-dependent formatting during
             ' tree building uses it.
             Me.InitializeCulture()
-            Dim headControl As HtmlHead
-            Dim formControl As HtmlForm
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            headControl = Me.__BuildControl__control2()
-            parser.AddParsedSubObject(headControl)
+            parser.AddParsedSubObject(Me.__BuildControl__control2())
             ' Vertical scrolling on the body is suppressed, so any overflowing list content must
             ' scroll inside its own container.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body style=""overflow-y: hidden;"">" & vbCrLf & "      "))
-            formControl = Me.__BuildControlform2()
-            parser.AddParsedSubObject(formControl)
+            parser.AddParsedSubObject(Me.__BuildControlform2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf))
         End Sub
 

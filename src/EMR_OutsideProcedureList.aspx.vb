@@ -61,7 +61,7 @@ Public Class EMR_OutsideProcedureList
         Dim ftpPath As String = ""
         Dim FilePath As String = ""
         Dim ExperssionDisp As String = ""
-        Dim Patientid As String = ""
+        Dim GroupKey As String = ""
         Dim AltStyle As String = ""
         Dim objhospSettings As New SettingsBLL
         Dim hseDTO As New HospitalSettingsDto()
@@ -117,7 +117,7 @@ Public Class EMR_OutsideProcedureList
                     ' Rows form one group while this key (pd_Code|pt_no|bmc_slno|bmc_cnt) stays
                     ' the same as the previous row's. The result must therefore be ordered so that
                     ' each group's sub-procedures directly follow their header row.
-                    If Patientid <> dr("pd_Code") & "|" & dr("pt_no") & "|" & dr("bmc_slno").ToString() & "|" & dr("bmc_cnt").ToString() Then
+                    If GroupKey <> dr("pd_Code") & "|" & dr("pt_no") & "|" & dr("bmc_slno").ToString() & "|" & dr("bmc_cnt").ToString() Then
                         ' Counts header and single rows only. Sub rows get their own numbering.
                         Slno = Slno + 1
                         ' A pd_Code that differs from TSC_PDCODESUB marks a group header. An equal
@@ -126,7 +126,7 @@ Public Class EMR_OutsideProcedureList
                             dr("Status") = "Group"
                             ' Restarts the sub-procedure numbering at 1 for each new group.
                             InnerSlno = 0
-                            If Patientid <> "" Then
+                            If GroupKey <> "" Then
                                 FirstRow = True
                                 FirstSubRow = True
                             End If
@@ -136,7 +136,7 @@ Public Class EMR_OutsideProcedureList
                     Else
                         dr("Status") = "Sub"
                     End If
-                    Patientid = dr("pd_Code") & "|" & dr("pt_no") & "|" & dr("bmc_slno").ToString() & "|" & dr("bmc_cnt").ToString()
+                    GroupKey = dr("pd_Code") & "|" & dr("pt_no") & "|" & dr("bmc_slno").ToString() & "|" & dr("bmc_cnt").ToString()
 
                     If dr("Status") = "Sub" Then
 

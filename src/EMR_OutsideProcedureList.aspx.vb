@@ -142,8 +142,8 @@ Public Class EMR_OutsideProcedureList
 
 
                         InnerSlno = InnerSlno + 1
-                        ' The class name is built from the same string as the header row's id at
-                        ' 231, so hidden sub rows can be matched to their group row.
+                        ' The class name is built from the same string as the header row's id below,
+                        ' so hidden sub rows can be matched to their group row.
                         StrHTML.AppendLine("<tr style='display:none;" + ExperssionDisp + "' class='tr" & HtmlText(dr("BMC_SLNO") & dr("pd_code") & dr("bmc_cnt")) & "' data-rowsub='Yes'>")
                         StrHTML.AppendLine("<td></td>")
                         StrHTML.AppendLine("<td></td>")
